@@ -206,8 +206,8 @@ Partial Class frmGongJu
             Exit Sub
         End If
 
-        ' The delete targets the ufSystem database. DBName is not set back afterwards in this
-        ' handler.
+        ' The delete targets the ufSystem database; DBName is set back to the account set's
+        ' database afterwards.
         clsCN.DBName = "ufSystem"
         Conn = New SqlClient.SqlConnection
         Conn = clsCN.ConnSQL
@@ -222,6 +222,7 @@ Partial Class frmGongJu
             lbMsg.ForeColor = ErrColor
             lbMsg.Text = "反启用" + MoKuai + "失败！"
         End If
+        clsCN.DBName = ConfigurationManager.AppSettings("ZhangTaoKu")
         Conn.Close()
     End Sub
 

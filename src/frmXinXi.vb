@@ -1,0 +1,9 @@
+Public Class frmXinXi
+
+    Public Sub New()
+        MyBase.New()
+
+        '该调用是 Windows 窗体设计器所必需的。
+        InitializeComponent()
+    End Sub
+End Class

@@ -1,0 +1,16 @@
+Module modMain
+    Public MyName As String
+    '帐套号，反启用时删除 ufSystem 中该帐套的模块登记
+    Public ZHangTaoHao As String
+    Public ErrColor As Color = Color.Red
+    Public OKColor As Color = Color.Blue
+
+    Public Sub Main()
+        '帐套号、帐套数据库名和 SQL Server 连接均取自配置文件
+        ZHangTaoHao = ConfigurationManager.AppSettings("ZhangTaoHao")
+        clsCN.DBName = ConfigurationManager.AppSettings("ZhangTaoKu")
+
+        Dim frm As New frmGongJu
+        frm.ShowDialog()
+    End Sub
+End Module
