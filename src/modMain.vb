@@ -6,7 +6,7 @@ Module modMain
     Public OKColor As Color = Color.Blue
 
     Public Sub Main()
-        '帐套号、帐套数据库名和 SQL Server 连接均取自配置文件
+        '帐套号和帐套数据库名取自配置文件；SQL Server 连接由 clsCN 从配置文件读取
         ZHangTaoHao = ConfigurationManager.AppSettings("ZhangTaoHao")
         clsCN.DBName = ConfigurationManager.AppSettings("ZhangTaoKu")
 
