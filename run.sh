@@ -11,8 +11,8 @@ mono stubs/bin/Debug/net48/SqlStandIn.exe "$port" "$STANDIN_DATA" "$STANDIN_SCRI
 trap 'kill $! 2>/dev/null; rm -rf "$STANDIN_DATA"' EXIT
 until (: > "/dev/tcp/127.0.0.1/$port") 2>/dev/null; do kill -0 $! && sleep 0.2 || exit 1; done
 x=xvfb-run\ -a
-[ "${1:-}" = start ] && [ -n "${DISPLAY:-}" ] && x=
 if [ "${1:-}" = start ]; then
+  [ -n "${DISPLAY:-}" ] && x=
   cd src/bin/Debug/net48 && $x mono TELVIVIA.exe
 else
   $x mono "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe tests/bin/Debug/net48/TELVIVIA.Tests.dll
