@@ -152,6 +152,7 @@ Partial Class frmGongJu
         lvi.SubItems.Add(MBD)
         lvMoKuai.Items.Add(lvi)
         lvi = Nothing
+        Conn.Close()
     End Sub
 
     Private Sub btQueDing_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btQueDing.Click
