@@ -7,7 +7,7 @@ Partial Class frmGongJu
         InitializeComponent()
     End Sub
 
-    Private Sub frmFanQiYong_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmGongJu_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Takes the form title from the executable's file name, e.g. "C:\Tools\Gongju.exe" becomes
         ' "C:\Tools\Gongju", LastIndexOf finds the last backslash at index 8, and Mid (1-based)
         ' starts at 10, giving "Gongju".
