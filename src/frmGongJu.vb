@@ -213,8 +213,8 @@ Partial Class frmGongJu
         Conn = New SqlClient.SqlConnection
         Conn = clsCN.ConnSQL
 
-        ' Single quotes are doubled so ZHangTaoHao and MKDM stay inside their string literals.
-        Sql = "DELETE FROM ua_account_sub WHERE cacc_id = '" + Replace(ZHangTaoHao, "'", "''") + "' AND cSub_ID = '" + Replace(MKDM, "'", "''") + "'"
+        ' Single quotes are doubled so ZhangTaoHao and MKDM stay inside their string literals.
+        Sql = "DELETE FROM ua_account_sub WHERE cacc_id = '" + Replace(ZhangTaoHao, "'", "''") + "' AND cSub_ID = '" + Replace(MKDM, "'", "''") + "'"
 
         If clsCN.ExecSQL(Sql) Then
             lbMsg.ForeColor = OKColor
