@@ -32,7 +32,6 @@ Partial Class frmGongJu
         Dim MBD As String
 
         Dim lvi As New ListViewItem
-        Conn = New SqlClient.SqlConnection
 
         'GL
         lvi.Text = "总帐系统"
@@ -210,7 +209,6 @@ Partial Class frmGongJu
         ' The delete targets the ufSystem database; DBName is set back to the account set's
         ' database afterwards.
         clsCN.DBName = "ufSystem"
-        Conn = New SqlClient.SqlConnection
         Conn = clsCN.ConnSQL
 
         ' Single quotes are doubled so ZhangTaoHao and MKDM stay inside their string literals.
