@@ -1,4 +1,4 @@
-' One test a job of TELVIVIA, through Sub Main, frmGongJu and clsCN, against the SQL Server
+' Tests of the list, 反启用, 帮 助 and 关 闭, run through Sub Main, frmGongJu and clsCN, against the SQL Server
 ' stand-in; run.sh starts it on STANDIN_DATA and each test rebuilds its databases from STANDIN_SCRIPT.
 Public Class GongJuTests
     Private ReadOnly Data As String = Environment.GetEnvironmentVariable("STANDIN_DATA")
